@@ -146,9 +146,10 @@ Public Class Form1
 
 
 #Region "勤怠連携の場合"
-            ' DAT_JSON is passed to the Excel builder, so clearing it first drops rows left from
-            ' an earlier run.
+            ' DAT_JSON and DAT_JSON_Day are passed to the Excel builder, so clearing them first
+            ' drops rows left from an earlier run.
             DAT_JSON.Clear()
+            DAT_JSON_Day.Clear()
             ''勤怠連携の場合
             If FORM01_TYPE = "1" Then
 
@@ -186,13 +187,66 @@ Public Class Form1
                     cls_excel.Build_Yotei(txt_BackDir.Text, DAT_JSON)
 
                 End If
+#End Region
+
+#Region "工数集計の場合"
+            ElseIf FORM01_TYPE = "3" Then
+
+                ServerURL_yyyymm = "http://" & FORM01_SV_IP & SERVER_URL_WorkTotal
+                wstr = Send_yoteiCmd(FORM01_USER_ID, FORM01_YYYYMM, ServerURL_yyyymm)
+
+                If wstr = "" Then
+                    MsgBox("印刷データの取得に失敗しました。")
+                Else
+                    ''Jsonの変換
+                    Call Cls2.Get_JsonWorkTotal(wstr)
+
+                    ''excel作成
+                    cls_excel.Build_Worktotal(txt_BackDir.Text, DAT_JSON)
+
+                End If
+#End Region
+
+#Region "作業一覧の場合"
+            ElseIf FORM01_TYPE = "4" Then
+
+                ServerURL_yyyymm = "http://" & FORM01_SV_IP & SERVER_URL_Work
+                wstr = Send_yoteiCmd(FORM01_USER_ID, FORM01_YYYYMM, ServerURL_yyyymm)
+
+                If wstr = "" Then
+                    MsgBox("印刷データの取得に失敗しました。")
+                Else
+                    ''Jsonの変換
+                    Call Cls2.Get_JsonWork(wstr)
+
+                    ''excel作成
+                    cls_excel.Build_WorkList(txt_BackDir.Text, DAT_JSON)
+
+                End If
+#End Region
+
+#Region "週報の場合"
+            ElseIf FORM01_TYPE = "5" Then
+
+                ServerURL_yyyymm = "http://" & FORM01_SV_IP & SERVER_URL_Week
+                wstr = Send_yoteiCmd(FORM01_USER_ID, FORM01_YYYYMM, ServerURL_yyyymm)
+
+                If wstr = "" Then
+                    MsgBox("印刷データの取得に失敗しました。")
+                Else
+                    ''Jsonの変換
+                    Call Cls2.Get_JsonWeek(wstr)
+
+                    ''excel作成
+                    cls_excel.Build_WeekRep(txt_BackDir.Text, DAT_JSON, DAT_JSON_Day)
+
+                End If
             End If
 #End Region
 
 
-            ' Reached for every type after a save path was chosen. This includes types 3 to 5,
-            ' which fetch nothing in this method, and runs where the fetch failed. So this message
-            ' alone does not show that a file was written.
+            ' Reached for every type after a save path was chosen, and runs where the fetch
+            ' failed. So this message alone does not show that a file was written.
             MsgBox(txt_BackDir.Text & " を出力しました。")
             Me.Close()
         Catch ex As Exception

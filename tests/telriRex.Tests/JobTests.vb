@@ -50,6 +50,56 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Work_hour_totals_have_a_row_a_task_and_the_sum()
+        Dim sh = Build("2026-11", Sub(path)
+                                      Call New Class2().Get_JsonWorkTotal("[" &
+                                          "{""id"":""1"",""pro_name"":""A社 システム"",""sagyou"":""12.5"",""user_id"":""u001"",""user_name"":""山田 太郎""}," &
+                                          "{""id"":""2"",""pro_name"":""社内"",""sagyou"":""5"",""user_id"":""u001"",""user_name"":""山田 太郎""}]")
+                                      cls_excel.Build_Worktotal(path, Form.DAT_JSON)
+                                  End Sub)
+
+        Assert.Equal("工数集計", sh.SheetName)
+        Assert.Equal("2026年11月 工数集計", Text(sh, "A2"))
+        Assert.Equal("作業者名： 山田 太郎", Text(sh, "A4"))
+        Assert.Equal({"A社 システム", "12.5", "社内", "5"}, {Text(sh, "A7"), Text(sh, "B7"), Text(sh, "A8"), Text(sh, "B8")})
+        Assert.Equal({"計", "SUM(B7:B8)"}, {Text(sh, "A9"), Text(sh, "B9")})
+    End Sub
+
+    Private Const WORK As String = "[" &
+        "{""id"":""3"",""user_id"":""u001"",""user_name"":""山田 太郎"",""s_date"":""2026-11-03"",""start_date"":""09:00"",""end_date"":""19:30"",""pro_name"":""A社 システム"",""main_name"":""設計"",""sagyou"":""9.5""}," &
+        "{""id"":""1"",""user_id"":""u001"",""user_name"":""山田 太郎"",""s_date"":""2026-11-02"",""start_date"":""09:00"",""end_date"":""12:00"",""pro_name"":""A社 システム"",""main_name"":""打合せ"",""sagyou"":""3""}," &
+        "{""id"":""2"",""user_id"":""u001"",""user_name"":""山田 太郎"",""s_date"":""2026-11-02"",""start_date"":""13:00"",""end_date"":""18:00"",""pro_name"":""社内"",""main_name"":""事務"",""sagyou"":""5""}]"
+
+    <Fact>
+    Public Sub Task_list_has_a_row_a_record_and_the_sum()
+        Dim sh = Build("2026-11", Sub(path)
+                                      Call New Class2().Get_JsonWork(WORK)
+                                      cls_excel.Build_WorkList(path, Form.DAT_JSON)
+                                  End Sub)
+
+        Assert.Equal("作業一覧", sh.SheetName)
+        Assert.Equal("2026年11月 作業一覧", Text(sh, "A2"))
+        Assert.Equal({"2026-11-03", "09:00", "19:30", "A社 システム", "設計", "9.5"},
+                     {Text(sh, "A7"), Text(sh, "B7"), Text(sh, "C7"), Text(sh, "D7"), Text(sh, "E7"), Text(sh, "F7")})
+        Assert.Equal({"計", "SUM(F7:F9)"}, {Text(sh, "E10"), Text(sh, "F10")})
+    End Sub
+
+    <Fact>
+    Public Sub Weekly_report_groups_records_under_each_day_with_the_sum()
+        Dim sh = Build("2026-11", Sub(path)
+                                      Call New Class2().Get_JsonWeek("{""day"":[""2026-11-01"",""2026-11-02"",""2026-11-03""],""data"":" & WORK & "}")
+                                      cls_excel.Build_WeekRep(path, Form.DAT_JSON, Form.DAT_JSON_Day)
+                                  End Sub)
+
+        Assert.Equal("週報", sh.SheetName)
+        Assert.Equal("2026-11-01 週報", Text(sh, "A2"))
+        Assert.Equal({"2026-11-02", "打合せ", "", "事務", "2026-11-03", "設計"},
+                     {Text(sh, "A7"), Text(sh, "E7"), Text(sh, "A8"), Text(sh, "E8"), Text(sh, "A9"), Text(sh, "E9")})
+        Assert.Equal({"計", "SUM(F7:F9)"}, {Text(sh, "E10"), Text(sh, "F10")})
+        Assert.Equal(10, Last_Row(sh, 7))
+    End Sub
+
+    <Fact>
     Public Sub Empty_schedule_sheet_holds_title_labels_and_header_only()
         Dim sh = Build("2026-11", Sub(path) cls_excel.Build_Test(path))
 
