@@ -156,9 +156,11 @@ Public Class Form1
                 ServerURL_yyyymm = "http://" & FORM01_SV_IP & SERVER_URL_Kimu
                 wstr = Send_yoteiCmd(FORM01_USER_ID, FORM01_YYYYMM, ServerURL_yyyymm)
 
-                ' An empty response body is treated as a failed fetch, and no Excel file is built.
+                ' An empty response body is treated as a failed fetch: no Excel file is built, and the
+                ' form stays open so that the path can be checked and [印刷] pressed again.
                 If wstr = "" Then
                     MsgBox("印刷データの取得に失敗しました。")
+                    Exit Sub
                 Else
                     ''Jsonの変換
                     Cls2.Get_JsonStr(wstr)
@@ -179,6 +181,7 @@ Public Class Form1
 
                 If wstr = "" Then
                     MsgBox("印刷データの取得に失敗しました。")
+                    Exit Sub
                 Else
                     ''Jsonの変換
                     Call Cls2.Get_JsonYotei_02(wstr)
@@ -197,6 +200,7 @@ Public Class Form1
 
                 If wstr = "" Then
                     MsgBox("印刷データの取得に失敗しました。")
+                    Exit Sub
                 Else
                     ''Jsonの変換
                     Call Cls2.Get_JsonWorkTotal(wstr)
@@ -215,6 +219,7 @@ Public Class Form1
 
                 If wstr = "" Then
                     MsgBox("印刷データの取得に失敗しました。")
+                    Exit Sub
                 Else
                     ''Jsonの変換
                     Call Cls2.Get_JsonWork(wstr)
@@ -233,6 +238,7 @@ Public Class Form1
 
                 If wstr = "" Then
                     MsgBox("印刷データの取得に失敗しました。")
+                    Exit Sub
                 Else
                     ''Jsonの変換
                     Call Cls2.Get_JsonWeek(wstr)
@@ -245,8 +251,7 @@ Public Class Form1
 #End Region
 
 
-            ' Reached for every type after a save path was chosen, and runs where the fetch
-            ' failed. So this message alone does not show that a file was written.
+            ' Reached after a save path was chosen and the fetch did not fail.
             MsgBox(txt_BackDir.Text & " を出力しました。")
             Me.Close()
         Catch ex As Exception
@@ -256,9 +261,17 @@ Public Class Form1
 
     End Sub
     Private Sub btn_Exec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Exec.Click
+        Try
+            Call Exec_Proc()
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
     End Sub
 
     Private Sub btn_save_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_save.Click
+        If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            txt_BackDir.Text = SaveFileDialog1.FileName
+        End If
     End Sub
 
 

@@ -231,6 +231,7 @@ Public Class cls_excel
                 End If
 
                 .Cell("A3").Str = user_id
+                .Cell("A4").Str = user_name
 
                 .Cell("A3:B4").Attr.FontStyle = ExcelCreator.xlFontStyle.BOLD
                 .Cell("A3:B3").Attr.LineBottom = ExcelCreator.xlLineStyle.LS_HAIRLINE

@@ -44,7 +44,7 @@ Public Class JobTests
 
         Assert.Equal("予定一覧", sh.SheetName)
         Assert.Equal("2026-11 予定一覧", Text(sh, "A2"))
-        Assert.Equal("作業者ID： u001", Text(sh, "A3"))
+        Assert.Equal({"作業者ID： u001", "作業者名： 山田 太郎"}, {Text(sh, "A3"), Text(sh, "A4")})
         Assert.Equal({"2026-11-02", "A社 打合せ"}, {Text(sh, "A7"), Text(sh, "B7")})
         Assert.Equal(8, Last_Row(sh, 7))
     End Sub
