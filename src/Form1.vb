@@ -251,7 +251,7 @@ Public Class Form1
 #End Region
 
 
-            ' Reached after a save path was chosen and the fetch did not fail.
+            ' Reached after a save path was chosen, unless the fetch failed above.
             MsgBox(txt_BackDir.Text & " を出力しました。")
             Me.Close()
         Catch ex As Exception
