@@ -247,11 +247,15 @@ Public Class Form1
                     cls_excel.Build_WeekRep(txt_BackDir.Text, DAT_JSON, DAT_JSON_Day)
 
                 End If
+            Else
+                ' typ が 1～5 以外 (無い場合も) は何も取得も出力もしない
+                MsgBox("印刷データの取得に失敗しました。")
+                Exit Sub
             End If
 #End Region
 
 
-            ' Reached after a save path was chosen, unless the fetch failed above.
+            ' Reached after a save path was chosen and a file was written for typ 1 to 5.
             MsgBox(txt_BackDir.Text & " を出力しました。")
             Me.Close()
         Catch ex As Exception

@@ -152,6 +152,8 @@ Public Class cls_excel
             End With
 
         Catch ex As Exception
+            ' 途中で失敗したブックは保存せずに閉じる (共有の XlsCreator1 に開いたまま残さない)
+            Form1.XlsCreator1.CloseBook(False)
             ' Throw without an argument rethrows the same exception with its original stack trace,
             ' so callers see the failure from the ExcelCreator call or from late binding directly.
             Throw
@@ -291,6 +293,7 @@ Public Class cls_excel
             End With
 
         Catch ex As Exception
+            Form1.XlsCreator1.CloseBook(False)
             Throw
 
         End Try
@@ -428,6 +431,7 @@ Public Class cls_excel
             End With
 
         Catch ex As Exception
+            Form1.XlsCreator1.CloseBook(False)
             Throw
 
         End Try
@@ -588,6 +592,7 @@ Public Class cls_excel
             End With
 
         Catch ex As Exception
+            Form1.XlsCreator1.CloseBook(False)
             Throw
 
         End Try
@@ -798,6 +803,7 @@ Public Class cls_excel
             End With
 
         Catch ex As Exception
+            Form1.XlsCreator1.CloseBook(False)
             Throw
 
 

@@ -11,11 +11,12 @@ Module mdl_http
             qs.Add("uid", a_did)
             qs.Add("yyyymm", a_yyyy)
 
-            Dim wc As New System.Net.WebClient()
-            ' Sends uid and yyyymm as a form-encoded POST. Network and HTTP errors propagate to
-            ' the caller.
-            Dim resData As Byte() = wc.UploadValues(serverURLStr, qs)
-            wc.Dispose()
+            Dim resData As Byte()
+            Using wc As New System.Net.WebClient()
+                ' Sends uid and yyyymm as a form-encoded POST. Network and HTTP errors propagate to
+                ' the caller, and the web client is released either way.
+                resData = wc.UploadValues(serverURLStr, qs)
+            End Using
 
             ''/* サーバーから送られてきたデータを文字列として取得 */
             Dim resDataStr As String = System.Text.Encoding.UTF8.GetString(resData)

@@ -43,9 +43,9 @@ Module mdl_main
                 'キーと値に分割
                 pair = results.Split("="c)
                 'すでにキーが登録済みかを確認
-                If ReturnDic.ContainsKey(pair(0)) = False Then
-                    ' On a duplicate key the first occurrence wins. A pair without "=" throws
-                    ' IndexOutOfRangeException.
+                If pair.Length > 1 AndAlso ReturnDic.ContainsKey(pair(0)) = False Then
+                    ' On a duplicate key the first occurrence wins. A pair without "=" (or a link
+                    ' without a query string) is skipped and leaves its slot Nothing.
                     ReturnDic.Add(pair(0), pair(1))
 
                     'キーがtypかを比較
@@ -98,9 +98,9 @@ Module mdl_main
     '''     314159265.358979d -> 314000000d
     ''' </remarks>
     Public Function com_Truncate(ByVal value As Decimal, ByVal position As Integer) As Decimal
-        ' ^ returns Double, so the arithmetic runs in Double. With position 2, 3.14159 becomes
-        ' 314.159, truncates to 314, then 3.14. Truncate rounds toward zero.
-        Return Truncate(value * (10 ^ position)) / (10 ^ position)
+        ' ^ returns Double, so the power is turned back into Decimal and the arithmetic stays
+        ' exact: with position 2, 0.29 becomes 29, not 28.999…. Truncate rounds toward zero.
+        Return Truncate(value * CDec(10 ^ position)) / CDec(10 ^ position)
     End Function
 
 End Module

@@ -11,6 +11,15 @@ Public Class JobTests
         Launcher.Set_Link("http://localhost/telriRex.application?typ=2&uid=u001&yyyymm=2026-11&svip=127.0.0.1:18080")
 
         Assert.Equal(New String() {"2", Nothing, "u001", "2026-11", "127.0.0.1:18080", Nothing}, GetQueryStringParameters_03())
+
+        ' "=" の無い組は読み飛ばす
+        Launcher.Set_Link("http://localhost/telriRex.application?typ=1&uid&yyyymm=2026-11")
+        Assert.Equal(New String() {"1", Nothing, Nothing, "2026-11", Nothing, Nothing}, GetQueryStringParameters_03())
+    End Sub
+
+    <Fact>
+    Public Sub Truncate_cuts_decimal_places_exactly()
+        Assert.Equal(0.29D, com_Truncate(0.29D, 2))
     End Sub
 
     <Fact>
