@@ -448,8 +448,7 @@ Public Class cls_excel
                                     ByVal dat As ArrayList)
 
         ' Builds the task list with date, start, end, task, detail and hours for each element.
-        ' Every value goes through CStr, and sagyou also goes through CDbl, which throws for text
-        ' that is not a number.
+        ' sagyou is written as a number, which throws for text that is not a number.
         Dim sheet_name As String
         Dim user_id As String
         Dim user_name As String
@@ -559,12 +558,12 @@ Public Class cls_excel
                 If dat.Count <> 0 Then
                     For i = 0 To dat.Count - 1
                         c_last = i + 7
-                        .Cell(c_day & CStr(c_last)).Str = CStr(dat(i).s_date)
-                        .Cell(c_sin & CStr(c_last)).Str = CStr(dat(i).start_date)
-                        .Cell(c_tai & CStr(c_last)).Str = CStr(dat(i).end_date)
-                        .Cell(c_sagyo & CStr(c_last)).Str = CStr(dat(i).pro_name)
-                        .Cell(c_koukei & CStr(c_last)).Str = CStr(dat(i).main_name)
-                        .Cell(c_bikou & CStr(c_last)).Double = CDbl(dat(i).sagyou)
+                        .Cell(c_day & CStr(c_last)).Str = dat(i).s_date
+                        .Cell(c_sin & CStr(c_last)).Str = dat(i).start_date
+                        .Cell(c_tai & CStr(c_last)).Str = dat(i).end_date
+                        .Cell(c_sagyo & CStr(c_last)).Str = dat(i).pro_name
+                        .Cell(c_koukei & CStr(c_last)).Str = dat(i).main_name
+                        .Cell(c_bikou & CStr(c_last)).Double = dat(i).sagyou
 
                         '罫線
                         .Cell(c_day & CStr(c_last)).Attr.LineLeft = ExcelCreator.xlLineStyle.LS_HAIRLINE
@@ -734,7 +733,7 @@ Public Class cls_excel
                     ' records twice, and a day without records gets no row.
                     For m = 0 To day_d.Count - 1
                         cnt = 0
-                        saved_date = CStr(day_d(m))
+                        saved_date = day_d(m)
                         For n = 0 To dat.Count - 1
                             ' The match is on the text of each value, so s_date must give exactly
                             ' the same string as the day_d entry it belongs to. Within one day the
@@ -744,7 +743,7 @@ Public Class cls_excel
                                 ' rows of the same day leave A blank, so the day reads as one
                                 ' block.
                                 If cnt = 0 Then
-                                    .Cell(c_day & CStr(c_last)).Str = CStr(dat(n).s_date)
+                                    .Cell(c_day & CStr(c_last)).Str = dat(n).s_date
                                 Else
                                     ' The row borders below start at column B, so column A of a
                                     ' day's block gets its bottom line here, on every row after
@@ -752,11 +751,11 @@ Public Class cls_excel
                                     .Cell(c_day & CStr(c_last)).Attr.LineBottom = ExcelCreator.xlLineStyle.LS_HAIRLINE
                                 End If
 
-                                .Cell(c_sin & CStr(c_last)).Str = CStr(dat(n).start_date)
-                                .Cell(c_tai & CStr(c_last)).Str = CStr(dat(n).end_date)
-                                .Cell(c_sagyo & CStr(c_last)).Str = CStr(dat(n).pro_name)
-                                .Cell(c_koukei & CStr(c_last)).Str = CStr(dat(n).main_name)
-                                .Cell(c_bikou & CStr(c_last)).Double = CDbl(dat(n).sagyou)
+                                .Cell(c_sin & CStr(c_last)).Str = dat(n).start_date
+                                .Cell(c_tai & CStr(c_last)).Str = dat(n).end_date
+                                .Cell(c_sagyo & CStr(c_last)).Str = dat(n).pro_name
+                                .Cell(c_koukei & CStr(c_last)).Str = dat(n).main_name
+                                .Cell(c_bikou & CStr(c_last)).Double = dat(n).sagyou
 
                                 '罫線
                                 .Cell(c_day & CStr(c_last)).Attr.LineLeft = ExcelCreator.xlLineStyle.LS_HAIRLINE
