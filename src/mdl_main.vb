@@ -1,4 +1,3 @@
-Imports System.Object
 Imports System.Deployment.Application
 Imports System.Web
 Imports System.Math
@@ -21,27 +20,24 @@ Module mdl_main
         '配置されたかどうか判断
         If ApplicationDeployment.IsNetworkDeployed Then
             'QueryStringを取得
-            Dim ishu As String
-            ishu = AppDomain.CurrentDomain.SetupInformation.ActivationArguments.ActivationData(0)
-            Dim uri As Uri = New Uri(ishu)
+            Dim uri As Uri = New Uri(AppDomain.CurrentDomain.SetupInformation.ActivationArguments.ActivationData(0))
             Dim qs As String
             ' Uri.Query keeps the leading "?", so the first key arrives as "?typ". typ is picked
             ' up only when it comes first.
             qs = uri.Query
 
-            Dim aaa As String = qs
-            Dim results As String
+            Dim pairStr As String
             Dim pairs() As String = Nothing
             Dim pair() As String = Nothing
 
             '"&"で分割してキーと値の組
-            pairs = aaa.Split("&"c)
+            pairs = qs.Split("&"c)
             ' Values are not URL-decoded, and a value containing "=" is cut at that sign.
-            For Each results In pairs
+            For Each pairStr In pairs
 
 
                 'キーと値に分割
-                pair = results.Split("="c)
+                pair = pairStr.Split("="c)
                 'すでにキーが登録済みかを確認
                 If pair.Length > 1 AndAlso ReturnDic.ContainsKey(pair(0)) = False Then
                     ' On a duplicate key the first occurrence wins. A pair without "=" (or a link
