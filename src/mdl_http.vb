@@ -2,20 +2,19 @@ Imports System
 Imports System.Text
 
 Module mdl_http
-    Function Send_yoteiCmd(ByVal a_did As String, ByVal a_yyyy As String, ByVal a_url As String) As String
+    Function Send_yoteiCmd(ByVal a_uid As String, ByVal a_yyyymm As String, ByVal a_url As String) As String
 
         Try
-            Dim serverURLStr As String = a_url
             ''/* POSTするデータ */
             Dim qs As New System.Collections.Specialized.NameValueCollection()
-            qs.Add("uid", a_did)
-            qs.Add("yyyymm", a_yyyy)
+            qs.Add("uid", a_uid)
+            qs.Add("yyyymm", a_yyyymm)
 
             Dim resData As Byte()
             Using wc As New System.Net.WebClient()
                 ' Sends uid and yyyymm as a form-encoded POST. Network and HTTP errors propagate to
                 ' the caller, and the web client is released either way.
-                resData = wc.UploadValues(serverURLStr, qs)
+                resData = wc.UploadValues(a_url, qs)
             End Using
 
             ''/* サーバーから送られてきたデータを文字列として取得 */
