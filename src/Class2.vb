@@ -19,7 +19,7 @@ Public Class Class2
     ''' <summary>
     ''' 予定 (kimu_dat の配列) を Form1.DAT_JSON に追加
     ''' </summary>
-    Public Sub Get_JsonYotei_02(ByVal a_json As String)
+    Public Sub Get_JsonYotei(ByVal a_json As String)
         Try
             Add_Rows(Of Form1.kimu_dat)(JToken.Parse(a_json), Form1.DAT_JSON)
         Catch ex As Exception

@@ -68,13 +68,13 @@ Public Class Form1
             Me.Text = PAGE_TITLE
 
             ''GET データを取得
-            Dim paramret As Object = GetQueryStringParameters_03()
+            Dim paramret As Object = GetQueryStringParameters()
 
             '' typ/type = 1:勤怠連携
             '' typ/type = 2:予定連携 
             ''
             FORM01_TYPE = paramret(0)
-            ' Indexes match the slots filled by GetQueryStringParameters_03: 0 typ, 2 uid, 3
+            ' Indexes match the slots filled by GetQueryStringParameters: 0 typ, 2 uid, 3
             ' yyyymm, 4 svip. Slot 1 (mode) is not read here. A parameter missing from the link
             ' leaves its field Nothing.
             FORM01_USER_ID = paramret(2)
@@ -184,7 +184,7 @@ Public Class Form1
                     Exit Sub
                 Else
                     ''Jsonの変換
-                    Call Cls2.Get_JsonYotei_02(wstr)
+                    Call Cls2.Get_JsonYotei(wstr)
 
                     ''excel作成
                     cls_excel.Build_Yotei(txt_BackDir.Text, DAT_JSON)

@@ -10,7 +10,7 @@ Module mdl_main
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetQueryStringParameters_03() As String()
+    Public Function GetQueryStringParameters() As String()
 
         Dim ReturnDic As New Dictionary(Of String, String)
         ' Slots 0 to 5 hold typ, mode, uid, yyyymm and svip; slot 5 is never filled. Outside a

@@ -10,11 +10,11 @@ Public Class JobTests
     Public Sub Link_is_read_after_the_launchers_hand_over()
         Launcher.Set_Link("http://localhost/telriRex.application?typ=2&uid=u001&yyyymm=2026-11&svip=127.0.0.1:18080")
 
-        Assert.Equal(New String() {"2", Nothing, "u001", "2026-11", "127.0.0.1:18080", Nothing}, GetQueryStringParameters_03())
+        Assert.Equal(New String() {"2", Nothing, "u001", "2026-11", "127.0.0.1:18080", Nothing}, GetQueryStringParameters())
 
         ' "=" の無い組は読み飛ばす
         Launcher.Set_Link("http://localhost/telriRex.application?typ=1&uid&yyyymm=2026-11")
-        Assert.Equal(New String() {"1", Nothing, Nothing, "2026-11", Nothing, Nothing}, GetQueryStringParameters_03())
+        Assert.Equal(New String() {"1", Nothing, Nothing, "2026-11", Nothing, Nothing}, GetQueryStringParameters())
     End Sub
 
     <Fact>
@@ -47,7 +47,7 @@ Public Class JobTests
     <Fact>
     Public Sub Schedule_list_has_the_worker_and_a_row_a_day()
         Dim sh = Build("2026-11", Sub(path)
-                                      Call New Class2().Get_JsonYotei_02(KIMU)
+                                      Call New Class2().Get_JsonYotei(KIMU)
                                       cls_excel.Build_Yotei(path, Form.DAT_JSON)
                                   End Sub)
 
