@@ -1,6 +1,6 @@
 Imports telriRex
 
-Public Class JobTests
+Public Class PrintTests
 
     Private Const KIMU As String = "[" &
         "{""id"":""1"",""user_id"":""u001"",""user_name"":""山田 太郎"",""s_date"":""2026-11-02"",""start_date"":""09:00"",""end_date"":""18:00"",""sagyou"":""8"",""kyukei"":""1"",""yotei_txt"":""A社 打合せ""}," &
